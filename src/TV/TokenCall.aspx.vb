@@ -80,6 +80,12 @@ Public Class TV_TokenCall
         FillScreen()
     End Sub
 
+    ' The head script's SetRoom posts HoCode|UserCode|token kind as the event argument: register it for event validation.
+    Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
+        ClientScript.RegisterForEventValidation(btnSetResetCounter.UniqueID, Session("HoCode") & "|" & Session("UserCode") & "|" & Request("CallFrom"))
+        MyBase.Render(writer)
+    End Sub
+
     Private Sub ShowMessage(ByVal text As String)
         ScriptManager.RegisterStartupScript(Me, Me.GetType(), "Message", "ShowMessage('" & text & "');", True)
     End Sub
