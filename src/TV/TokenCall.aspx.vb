@@ -14,11 +14,8 @@ Public Class TV_TokenCall
     Protected WithEvents btnArrived As ImageButton
     Protected WithEvents btnServSkip, btnServCall, btnSetResetCounter As Button
 
-    Private Sub Page_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        If Not IsPostBack Then FillScreen()
-    End Sub
-
-    Private Sub FillScreen()
+    ' Fills the screen on every load, after the postback's handler has done its work.
+    Private Sub Page_PreRender(ByVal sender As Object, ByVal e As EventArgs) Handles Me.PreRender
         Dim callFrom As String = Request("CallFrom")
         lblHeader.InnerText = callFrom & " Token Call"
         Dim tokens As DataTable = Db("SELECT SlNo, TokenNo, TokenType FROM Tokens WHERE HoCode=@p0 AND TokenType=@p1 AND TokenDate=CURDATE() AND Status='W' ORDER BY SlNo", Session("HoCode"), callFrom)
@@ -50,7 +47,6 @@ Public Class TV_TokenCall
         Else
             Db("REPLACE INTO UserCounters (HoCode, UserCode, TokenType, RoomCode) VALUES (@p0, @p1, @p2, @p3)", args(0), args(1), args(2), CMBOPcounterRooms.Value)
         End If
-        FillScreen()
     End Sub
 
     Private Sub btnServCall_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnServCall.Click
@@ -60,13 +56,11 @@ Public Class TV_TokenCall
             Db("UPDATE Tokens SET Status='C', RoomCode=@p0, CalledBy=@p1 WHERE SlNo=@p2 AND TokenType=@p3", hidDfltCounter.Value, Session("UserCode"), hdnTokenSlno.Value, hdnTokenTYpee.Value)
             hidTokenPopUp.Value = hdnTokencallno.Value
         End If
-        FillScreen()
     End Sub
 
     Private Sub btnArrived_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles btnArrived.Click
         Db("UPDATE Tokens SET Status='A' WHERE SlNo=@p0", hdnTokenSlno.Value)
         hidTokenPopUp.Value = ""
-        FillScreen()
     End Sub
 
     Private Sub btnServSkip_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnServSkip.Click
@@ -77,7 +71,6 @@ Public Class TV_TokenCall
             hidTokenPopUp.Value = ""
             txtSkip.Value = ""
         End If
-        FillScreen()
     End Sub
 
     ' The head script's SetRoom posts HoCode|UserCode|token kind as the event argument: register it for event validation.
