@@ -53,7 +53,7 @@ Namespace ASP
             __w.Write("' + '&USERCODE=' + '")
             __w.Write(Session("UserCode"))
             Me.WriteUTF8ResourceString(__w, 1233, 3277, True)
-            __w.Write(Request("CallFrom"))
+            __w.Write(HttpUtility.JavaScriptStringEncode(Request("CallFrom")))
             Me.WriteUTF8ResourceString(__w, 4510, 2362, True)
         End Sub
 

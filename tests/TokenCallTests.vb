@@ -28,6 +28,9 @@ Public Class TokenCallTests
         Assert.Contains("<option value=""TR2"">Test Room 2</option>", page)
         Assert.Contains("SetRoom('T1', 'TU', hidntokentype);", page)
         Assert.Contains("var hidntokentype = 'OP';", page)
+
+        Read(client.GetAsync("http://127.0.0.1:8080/TV/TokenCall.aspx?CallFrom=Doctor's").Result)
+        Assert.Contains("var hidntokentype = 'Doctor\u0027s';", page)
     End Sub
 
     <Fact>
