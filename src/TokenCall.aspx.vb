@@ -33,8 +33,7 @@ Namespace ASP
 
         Protected Overrides ReadOnly Property SupportAutoEvents() As Boolean
             Get
-                Dim result As Boolean = False
-                Return result
+                Return False
             End Get
         End Property
 
@@ -436,8 +435,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Public Overrides Function GetTypeHashCode() As Integer
-            Dim result As Integer = 1550620761
-            Return result
+            Return 1550620761
         End Function
 
         <DebuggerNonUserCode()>
