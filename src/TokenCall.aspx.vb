@@ -404,7 +404,7 @@ Namespace ASP
         End Function
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControldivErrorMessage(ByVal __ctrl As Control)
+        Private Sub __BuildControlContent2(ByVal __ctrl As Control)
             Dim pageForm As HtmlForm
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "     <div id=""divMessage"" class=""divNormalMessage"" style=""display: none"">" & vbCrLf & "    </div>" & vbCrLf & "    "))
@@ -418,7 +418,7 @@ Namespace ASP
             __ctrl.MasterPageFile = "~/TV/DisplaySystem.master"
             InitializeCulture()
             AddContentTemplate("head", New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf __BuildControlContent1)))
-            AddContentTemplate("ContentPlaceHolder1", New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf __BuildControldivErrorMessage)))
+            AddContentTemplate("ContentPlaceHolder1", New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf __BuildControlContent2)))
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf))
             parser.AddParsedSubObject(New LiteralControl(vbCrLf))
